@@ -444,7 +444,7 @@ Public Class Talrotro
     Public Function imprimergrille(Optional ByVal titre() As String = Nothing, Optional lignesParPage As Integer = 60, Optional ByVal lignesParPagepaysage As Integer = 45, Optional police As String = "Arial", Optional taille As Single = 10, Optional selection As typeselectionexport = typeselectionexport.exportertout, Optional ByVal tabsel() As Boolean = Nothing) As Integer
         Dim resu As DialogResult
         Dim larg As Integer = 0
-        Dim i As Long
+        Dim i As Integer
         copycontparam = Me
         ' Sized Columns.Count, one more than needed; only indexes 0 to Columns.Count - 1 are
         ' filled.
