@@ -26,8 +26,8 @@ Public Class Formajoutcolonne
                     parametat.tableaucolonnes(j) = parametat.tableaucolonnessupprimees(i)
                     k = UBound(parametat.largeurcolonnes)
                     ReDim Preserve parametat.largeurcolonnes(UBound(parametat.tableaucolonnes))
-                    For j = k To UBound(parametat.tableaucolonnes)
-                        parametat.largeurcolonnes(j) = copyorigcontparam.Columns(parametat.tableaucolonnes(i)).Width
+                    For j = k + 1 To UBound(parametat.tableaucolonnes)
+                        parametat.largeurcolonnes(j) = copyorigcontparam.Columns(parametat.tableaucolonnes(j)).Width
                     Next
                     j = UBound(parametat.tableaucolonnes)
                     ' ancientableau and ancientableaulargeur are kept at the same length as
@@ -35,7 +35,7 @@ Public Class Formajoutcolonne
                     ReDim Preserve ancientableau(UBound(parametat.tableaucolonnes))
                     ReDim Preserve ancientableaulargeur(UBound(parametat.tableaucolonnes))
                     ancientableau(j) = parametat.tableaucolonnessupprimees(i)
-                    ancientableaulargeur(j) = copyorigcontparam.Columns(parametat.tableaucolonnes(i)).Width
+                    ancientableaulargeur(j) = copyorigcontparam.Columns(parametat.tableaucolonnes(j)).Width
                 End If
             End If
         Next
@@ -43,12 +43,13 @@ Public Class Formajoutcolonne
             i = 0
         End If
         ' Entries are removed only after the first pass, so that grid row i still matches
-        ' tableaucolonnessupprimees(i) while columns are being added.
-        For i = 0 To Talrotro1.RowCount - 1
+        ' tableaucolonnessupprimees(i) while columns are being added. Rows are taken from the
+        ' last, so each removal leaves the entries of the rows before it in place.
+        For i = Talrotro1.RowCount - 1 To 0 Step -1
             If Talrotro1.Item(0, i).Value = True Then
                 If parametat.tableaucolonnessupprimees Is Nothing Then
                 Else
-                    For k = j To UBound(parametat.tableaucolonnessupprimees) - 1
+                    For k = i To UBound(parametat.tableaucolonnessupprimees) - 1
                         parametat.tableaucolonnessupprimees(k) = parametat.tableaucolonnessupprimees(k + 1)
                     Next
                     If UBound(parametat.tableaucolonnessupprimees) > 0 Then
@@ -76,6 +77,9 @@ Public Class Formajoutcolonne
     Private Sub Formajoutcolonne_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim i As Integer
         Dim row As DataGridViewRow
+        ' Rows first, as chargergrilleparam does: Mono's grid fails to clear the columns under
+        ' the rows of an earlier showing.
+        Talrotro1.Rows.Clear()
         Talrotro1.Columns.Clear()
         Dim dgcheckcolonne As New DataGridViewCheckBoxColumn
         dgcheckcolonne.HeaderText = "Sélectionné"

@@ -56,9 +56,12 @@ Public Class Formparam
         Next
         i = WritePrivateProfileString(parametat.sectionini, "AfficherColonnes", sauvecolonnes, parametat.pointini)
         sauvecolonnes = ""
+        ' Each width goes to its column's print position, its DisplayIndex.
         For i = 0 To UBound(parametat.largeurcolonnes)
-            parametat.largeurcolonnes(i) = Talrotroparam.Columns(Talrotroparam.Columns(i).DisplayIndex).Width
-            sauvecolonnes = sauvecolonnes & Talrotroparam.Columns(i).Width & IIf(i = UBound(parametat.tableaucolonnes), "", ",")
+            parametat.largeurcolonnes(Talrotroparam.Columns(i).DisplayIndex) = Talrotroparam.Columns(i).Width
+        Next
+        For i = 0 To UBound(parametat.largeurcolonnes)
+            sauvecolonnes = sauvecolonnes & parametat.largeurcolonnes(i) & IIf(i = UBound(parametat.tableaucolonnes), "", ",")
         Next
         i = WritePrivateProfileString(parametat.sectionini, "LargeurColonnes", sauvecolonnes, parametat.pointini)
         ' Position and size are written only when the bottom-right corner lies inside the primary
@@ -178,16 +181,22 @@ Public Class Formparam
         Dim i As Integer
         Dim resultat As MsgBoxResult = MsgBox("Voulez-vous supprimer la colonne " & Talrotroparam.Columns(colonneencours).HeaderText & " ?", MsgBoxStyle.OkCancel)
         If resultat = MsgBoxResult.Ok Then
+            ' The print position is the column's DisplayIndex, which a reorder moves away from
+            ' Column.Index, and its entry holds the source column that the removed list keeps.
+            Dim position As Integer = Talrotroparam.Columns(colonneencours).DisplayIndex
+            Dim supprimee As Integer = parametat.tableaucolonnes(position)
             Talrotroparam.Columns.RemoveAt(colonneencours)
             ' Shifting left and then dropping the last slot keeps both arrays parallel. Removing
             ' position 1 from {3,0,5} gives {3,5}.
-            For i = colonneencours To UBound(parametat.tableaucolonnes) - 1
+            For i = position To UBound(parametat.tableaucolonnes) - 1
                 parametat.tableaucolonnes(i) = parametat.tableaucolonnes(i + 1)
                 parametat.largeurcolonnes(i) = parametat.largeurcolonnes(i + 1)
             Next
             If UBound(parametat.tableaucolonnes) > 0 Then
                 ReDim Preserve parametat.tableaucolonnes(UBound(parametat.tableaucolonnes) - 1)
                 ReDim Preserve parametat.largeurcolonnes(UBound(parametat.largeurcolonnes) - 1)
+                ' Reloading puts Column.Index back in print order and retakes the baseline snapshot.
+                Call chargergrilleparam()
             Else
                 MsgBox("Dernière colonne ??")
                 ' The context menu offers removal only when more than one column remains, so this
@@ -198,10 +207,10 @@ Public Class Formparam
             ' Appending to the removed list makes the add command appear on the next right click.
             If parametat.tableaucolonnessupprimees Is Nothing Then
                 ReDim parametat.tableaucolonnessupprimees(0)
-                parametat.tableaucolonnessupprimees(0) = colonneencours
+                parametat.tableaucolonnessupprimees(0) = supprimee
             Else
                 ReDim Preserve parametat.tableaucolonnessupprimees(UBound(parametat.tableaucolonnessupprimees) + 1)
-                parametat.tableaucolonnessupprimees(UBound(parametat.tableaucolonnessupprimees)) = colonneencours
+                parametat.tableaucolonnessupprimees(UBound(parametat.tableaucolonnessupprimees)) = supprimee
             End If
         End If
     End Sub
@@ -211,7 +220,7 @@ Public Class Formparam
             MsgBox("Aucune colonne à ajouter ???")
             Exit Sub
         End If
-        If UBound(parametat.tableaucolonnessupprimees) = 0 Then
+        If UBound(parametat.tableaucolonnessupprimees) < 0 Then
             Exit Sub
         End If
         Formajoutcolonne.ShowDialog()

@@ -129,10 +129,8 @@ Public Class Talrotro
                 ligneencours &= Columns(j).HeaderText.ToString
                 If j < Columns.Count - 1 Then ligneencours &= separateur
             Next
+            PrintLine(10, ligneencours)
         End If
-
-        ' This line is written even without a header, so the file then starts with an empty line.
-        PrintLine(10, ligneencours)
 
         For i = 0 To Rows.Count - 1
             selectionner = True
@@ -252,7 +250,7 @@ Public Class Talrotro
             For i As Long = 0 To Columns.Count - 1
                 parametat.tableaucolonnes(i) = i
             Next
-            parametat.tableaucolonnessupprimees(0) = 0
+            parametat.tableaucolonnessupprimees = Nothing
         End If
 
         If parametat.tableaucolonnes IsNot Nothing Then
@@ -273,7 +271,7 @@ Public Class Talrotro
                     Next
                 End Try
                 ' Widths are cut or extended to one entry per printed column. Extended entries
-                ' take the width from copycontparam's column.
+                ' take the width from this grid's column.
                 If UBound(parametat.largeurcolonnes) = UBound(parametat.tableaucolonnes) Then
 
                 ElseIf UBound(parametat.largeurcolonnes) > UBound(parametat.tableaucolonnes) Then
@@ -283,13 +281,13 @@ Public Class Talrotro
                     res = UBound(parametat.largeurcolonnes)
                     ReDim Preserve parametat.largeurcolonnes(UBound(parametat.tableaucolonnes))
                     For i As Integer = res To UBound(parametat.tableaucolonnes)
-                        parametat.largeurcolonnes(i) = copycontparam.Columns(parametat.tableaucolonnes(i)).Width
+                        parametat.largeurcolonnes(i) = Columns(parametat.tableaucolonnes(i)).Width
                     Next
                 End If
             Else
                 ReDim parametat.largeurcolonnes(UBound(parametat.tableaucolonnes))
                 For i As Integer = 0 To UBound(parametat.tableaucolonnes)
-                    parametat.largeurcolonnes(i) = copycontparam.Columns(parametat.tableaucolonnes(i)).Width
+                    parametat.largeurcolonnes(i) = Columns(parametat.tableaucolonnes(i)).Width
                 Next
             End If
         End If
@@ -405,6 +403,8 @@ Public Class Talrotro
             End If
             forcerpaysage = False
         Else
+            PrintPreviewDialogtalrotro.Document.DefaultPageSettings.Landscape = False
+            PrintDialogtalrotro.PrinterSettings.DefaultPageSettings.Landscape = False
             If fgtitre Is Nothing Then
                 linesPerPage = parametat.lignesparpage
             Else
@@ -437,6 +437,9 @@ Public Class Talrotro
             ' the one set from the INI file.
             If resu <> Windows.Forms.DialogResult.Cancel Then
                 PrintDocumenttalrotro.DefaultPageSettings.Landscape = PrintDialogtalrotro.PrinterSettings.DefaultPageSettings.Landscape
+                ' Mono's preview leaves its own controller on the document; the printer needs the
+                ' standard one.
+                PrintDocumenttalrotro.PrintController = New Printing.StandardPrintController()
                 PrintDocumenttalrotro.Print()
             End If
         End If
@@ -514,6 +517,7 @@ Public Class Talrotro
                 End If
             End If
             totalpages = Math.Truncate(CDbl(copycontparam.RowCount) / CDbl(linesPerPage)) + 1
+            PrintDocumenttalrotro.PrintController = New Printing.StandardPrintController()
             PrintDocumenttalrotro.Print()
         End If
     End Function
@@ -521,6 +525,13 @@ Public Class Talrotro
 
         copycontparam = Me
         ReDim tabcol(copycontparam.Columns.Count)
+        If bordereauiris Then
+            biris_anclot = 0
+            biris_monttotf = 0
+            biris_monttotra = 0
+            biris_monttotrc = 0
+            biris_nbfac = 0
+        End If
 
         titreparam = titre
         Dim larg As Integer = 0
@@ -536,9 +547,10 @@ Public Class Talrotro
         fgtitre = titre
         wfont = New Font(police, taille, FontStyle.Regular)
         wpen = Pens.Black
-        ' Orientation comes only from forcerpaysage, which is not cleared here. fgselection,
-        ' fgtabsel, totalpages and the batch totals are not set here either, so they keep the
-        ' values from the last call that set them.
+        ' The preview shows every row. Orientation comes only from forcerpaysage, which is not
+        ' cleared here.
+        fgselection = typeselectionexport.exportertout
+        PrintDocumenttalrotro.DefaultPageSettings.Landscape = forcerpaysage
         If Not forcerpaysage Then
             If fgtitre Is Nothing Then
                 linesPerPage = lignesParPage
@@ -553,6 +565,7 @@ Public Class Talrotro
                 linesPerPage = lignesParPagepaysage - UBound(fgtitre)
             End If
         End If
+        totalpages = Math.Truncate(CDbl(copycontparam.RowCount) / CDbl(linesPerPage)) + 1
         PrintPreviewDialogtalrotro.ShowDialog()
 
     End Function
@@ -614,8 +627,8 @@ Public Class Talrotro
         End If
         deplagauche = e.MarginBounds.Left / 15
         Do While (ligneimprimee < linesPerPage) And (ligneencours < copycontparam.Rows.Count)
-            ' Rows left out by the selection still advance ypage and ligneimprimee, so they leave
-            ' an empty line on the page.
+            ' Rows left out by the selection still count toward ligneimprimee. They do not move
+            ' ypage down, so the printed rows follow one another.
             retenue = True
             If fgselection = typeselectionexport.selectionsurtableau Then
                 If fgtabsel(ligneencours) = False Then
@@ -641,8 +654,8 @@ Public Class Talrotro
                     End If
                     deplagauche += decalagecolonne(i, e)
                 Next
+                ypage += e.Graphics.MeasureString("X", wfont).Height
             End If
-            ypage += e.Graphics.MeasureString("X", wfont).Height
             ligneencours += 1
             ligneimprimee += 1
             deplagauche = e.MarginBounds.Left / 15
