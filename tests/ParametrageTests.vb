@@ -11,7 +11,7 @@ Public Class ParametrageTests
         Return g
     End Function
 
-    ''' <summary>Right-click on the header of the column at Index colonne, "Supprimer la colonne", then OK in the message box.</summary>
+    ''' <summary>Right-click on the header of the column at Index colonne, then "Supprimer la colonne"; a step answers its message box.</summary>
     Private Sub Supprimer(dialogue As Formparam, colonne As Integer)
         colonneencours = colonne
         dialogue.Talrotroparam_SupprimerColonne(Nothing, EventArgs.Empty)
