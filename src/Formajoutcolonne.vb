@@ -15,9 +15,9 @@ Public Class Formajoutcolonne
             If Talrotro1.Item(0, i).Value = True Then
                 If parametat.tableaucolonnes Is Nothing Then
                     ReDim parametat.tableaucolonnes(0)
-                    parametat.tableaucolonnes(0) = colonneencours
+                    parametat.tableaucolonnes(0) = parametat.tableaucolonnessupprimees(i)
                     ReDim parametat.largeurcolonnes(0)
-                    parametat.largeurcolonnes(0) = copyorigcontparam.Columns(i).Width
+                    parametat.largeurcolonnes(0) = copyorigcontparam.Columns(parametat.tableaucolonnes(0)).Width
                 Else
                     ' Both arrays grow to the same upper bound so that each width stays paired
                     ' with its column.

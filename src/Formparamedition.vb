@@ -24,6 +24,7 @@ Public Class Formparamedition
         For Each f As FontFamily In fontFamilies
             Cbpolice.Items.Add(f.Name)
         Next
+        installedFontCollection.Dispose()
 
     End Sub
 

@@ -116,7 +116,7 @@ Public Class Talrotro
 
 
         Try
-            ' File number 10 is fixed. It is closed only at the end of the function.
+            ' File number 10 is fixed. The Finally below closes it, even when writing fails.
             FileOpen(10, fichiersortie, OpenMode.Output)
         Catch ex As Exception
             MsgBox("Impossible de créer le fichier de sortie : " & ex.Message)
@@ -124,42 +124,45 @@ Public Class Talrotro
             Exit Function
         End Try
 
-        If avecheader Then
-            For j = 0 To Columns.Count - 1
-                ligneencours &= Columns(j).HeaderText.ToString
-                If j < Columns.Count - 1 Then ligneencours &= separateur
-            Next
-            PrintLine(10, ligneencours)
-        End If
-
-        For i = 0 To Rows.Count - 1
-            selectionner = True
-            If selection = typeselectionexport.selectionsurtableau Then
-                If tabsel(i) = False Then
-                    selectionner = False
-                End If
-            ElseIf selection = typeselectionexport.selectionsurpremierecolonne Then
-                ' Only rows whose first cell equals "OUI" are exported. Printing uses the same
-                ' test.
-                If Rows(i).Cells(0).Value <> "OUI" Then
-                    selectionner = False
-                End If
-            End If
-            If selectionner Then
-                ligneencours = ""
+        Try
+            If avecheader Then
                 For j = 0 To Columns.Count - 1
-                    ' A DBNull cell gives an empty field, and the separator is still written, so
-                    ' later fields keep their positions.
-                    If IsDBNull(Rows(i).Cells(j).Value) Then
-                    Else
-                        ligneencours &= Rows(i).Cells(j).Value
-                    End If
+                    ligneencours &= Columns(j).HeaderText.ToString
                     If j < Columns.Count - 1 Then ligneencours &= separateur
                 Next
                 PrintLine(10, ligneencours)
             End If
-        Next
-        FileClose(10)
+
+            For i = 0 To Rows.Count - 1
+                selectionner = True
+                If selection = typeselectionexport.selectionsurtableau Then
+                    If tabsel(i) = False Then
+                        selectionner = False
+                    End If
+                ElseIf selection = typeselectionexport.selectionsurpremierecolonne Then
+                    ' Only rows whose first cell equals "OUI" are exported. Printing uses the same
+                    ' test.
+                    If Rows(i).Cells(0).Value <> "OUI" Then
+                        selectionner = False
+                    End If
+                End If
+                If selectionner Then
+                    ligneencours = ""
+                    For j = 0 To Columns.Count - 1
+                        ' A DBNull cell gives an empty field, and the separator is still written, so
+                        ' later fields keep their positions.
+                        If IsDBNull(Rows(i).Cells(j).Value) Then
+                        Else
+                            ligneencours &= Rows(i).Cells(j).Value
+                        End If
+                        If j < Columns.Count - 1 Then ligneencours &= separateur
+                    Next
+                    PrintLine(10, ligneencours)
+                End If
+            Next
+        Finally
+            FileClose(10)
+        End Try
         exportergrille = 1
     End Function
 
@@ -265,9 +268,9 @@ Public Class Talrotro
                         parametat.largeurcolonnes(i) = Int(Tableaudechaines(i))
                     Next
                 Catch ex As Exception
-                    ReDim parametat.largeurcolonnes(Columns.Count - 1)
-                    For i As Long = 0 To Columns.Count - 1
-                        parametat.largeurcolonnes(i) = i
+                    ReDim parametat.largeurcolonnes(UBound(parametat.tableaucolonnes))
+                    For i As Long = 0 To UBound(parametat.tableaucolonnes)
+                        parametat.largeurcolonnes(i) = Columns(parametat.tableaucolonnes(i)).Width
                     Next
                 End Try
                 ' Widths are cut or extended to one entry per printed column. Extended entries
@@ -280,7 +283,7 @@ Public Class Talrotro
                 Else
                     res = UBound(parametat.largeurcolonnes)
                     ReDim Preserve parametat.largeurcolonnes(UBound(parametat.tableaucolonnes))
-                    For i As Integer = res To UBound(parametat.tableaucolonnes)
+                    For i As Integer = res + 1 To UBound(parametat.tableaucolonnes)
                         parametat.largeurcolonnes(i) = Columns(parametat.tableaucolonnes(i)).Width
                     Next
                 End If
@@ -607,6 +610,7 @@ Public Class Talrotro
             Next
             ypage += e.Graphics.MeasureString("X", wfontentete).Height
         End If
+        wfontentete.Dispose()
 
     End Sub
     Private Sub imprimerunepage(e As System.Drawing.Printing.PrintPageEventArgs)
@@ -797,9 +801,9 @@ Public Class Talrotro
         Else
             imprimerunepage(e)
         End If
-        ' The job ends when ligneencours reaches Me.RowCount, whichever grid copycontparam refers
-        ' to.
-        If ligneencours >= Me.RowCount Then
+        ' The job ends when ligneencours reaches Me.RowCount, or the rows of copycontparam when it
+        ' holds fewer, as the empty copy left by a settings dialog closed without OK.
+        If ligneencours >= Me.RowCount Or ligneencours >= copycontparam.RowCount Then
             e.HasMorePages = False
         Else
             e.HasMorePages = True

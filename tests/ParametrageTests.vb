@@ -70,6 +70,16 @@ Public Class ParametrageTests
                      Valider(d)
                  End Sub, AddressOf Fermer)
         Assert.IsType(Of Formparam)(dialogue)
+
+        ' Closed without OK, the dialog leaves an empty copy: the preview ends after one page. The
+        ' handler stops a job that would not end at its fifth page.
+        Dim pages = 0
+        AddHandler g.PrintDocumenttalrotro.PrintPage, Sub(s, e)
+                                                          pages += 1
+                                                          If pages = 5 Then e.HasMorePages = False
+                                                      End Sub
+        Repondre(Sub() g.imprimergrilleavecparametrage(ini, True), AddressOf Fermer, AddressOf Photographier)
+        Assert.Equal(1, pages)
     End Sub
 
     <Fact>
@@ -90,7 +100,7 @@ Public Class ParametrageTests
     <Fact>
     Public Sub Dialogue_titre_colonnes_retirees_puis_rajoutees()
         Dim g = Grille({"A", "B", "C", "D"}, {"a1", "b1", "c1", "d1"})
-        For Each largeur In {(0, 40), (1, 160), (2, 50), (3, 60)}
+        For Each largeur In {(0, 40), (1, 160), (2, 200), (3, 60)}
             g.Set_Colwidth(largeur.Item1, largeur.Item2)
         Next
         Dim listees As String() = Nothing
@@ -104,10 +114,17 @@ Public Class ParametrageTests
                 Supprimer(dialogue, 1)
                 Assert.Equal({0}, parametat.tableaucolonnes)
                 Assert.Equal({1, 3, 2}, parametat.tableaucolonnessupprimees)
+                ' C alone: its row lies past the columns shown.
                 dialogue.Talrotroparam_AjouterColonne(Nothing, EventArgs.Empty)
-                Assert.Equal({0, 3, 2}, parametat.tableaucolonnes)
-                Assert.Equal({40, 60, 50}, parametat.largeurcolonnes)
-                Assert.Equal({1}, parametat.tableaucolonnessupprimees)
+                Assert.Equal({0, 2}, parametat.tableaucolonnes)
+                Assert.Equal({40, 200}, parametat.largeurcolonnes)
+                Assert.Equal({1, 3}, parametat.tableaucolonnessupprimees)
+                Supprimer(dialogue, 1)
+                ' B and D, C left after them.
+                dialogue.Talrotroparam_AjouterColonne(Nothing, EventArgs.Empty)
+                Assert.Equal({0, 1, 3}, parametat.tableaucolonnes)
+                Assert.Equal({40, 160, 60}, parametat.largeurcolonnes)
+                Assert.Equal({2}, parametat.tableaucolonnessupprimees)
                 ' One removed column left: the command still opens the dialog.
                 dialogue.Talrotroparam_AjouterColonne(Nothing, EventArgs.Empty)
                 Assert.Null(parametat.tableaucolonnessupprimees)
@@ -116,14 +133,14 @@ Public Class ParametrageTests
             AddressOf Valider, AddressOf Valider, AddressOf Valider,
             Sub(d)
                 listees = CType(d, Formajoutcolonne).Talrotro1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
-                Ajouter(1, 2)(d)
+                Ajouter(2)(d)
             End Sub,
-            Ajouter(0), AddressOf Valider)
+            AddressOf Valider, Ajouter(0, 1), Ajouter(0), AddressOf Valider)
         Assert.Equal({"B", "D", "C"}, listees)
-        Assert.Equal({"Nouveau 1", "Nouveau 2", "A D C B", "a1 d1 c1 b1"}, Lignes(texte).Take(4))
+        Assert.Equal({"Nouveau 1", "Nouveau 2", "A B D C", "a1 b1 d1 c1"}, Lignes(texte).Take(4))
         Dim lignesIni = File.ReadAllLines(ini)
-        Assert.Contains("AfficherColonnes=0,3,2,1", lignesIni)
-        Assert.Contains("LargeurColonnes=40,60,50,160", lignesIni)
+        Assert.Contains("AfficherColonnes=0,1,3,2", lignesIni)
+        Assert.Contains("LargeurColonnes=40,160,60,200", lignesIni)
     End Sub
 
     <Fact>
