@@ -1,4 +1,4 @@
-Module Module1
+Module Parametrage
     Public Structure parametrageetat
         Dim pointini As String
         Dim sectionini As String
