@@ -416,7 +416,7 @@ Public Class Talrotro
         End If
         ' Worked example: 130 rows at 60 lines per page give Truncate(2.17) + 1 = 3, which is
         ' shown by %totalpages.
-        totalpages = Math.Truncate(CDbl(RowCount) / CDbl(linesPerPage)) + 1
+        totalpages = Math.Truncate(RowCount / linesPerPage) + 1
         ' The margin value is multiplied by 1000 / 25.4 and rounded into Margins. For example, 10
         ' becomes 394.
         PrintPreviewDialogtalrotro.Document.DefaultPageSettings.Margins.Top = ((parametat.margehaut * 1000) / 25.4)
@@ -519,7 +519,7 @@ Public Class Talrotro
                     linesPerPage = lignesParPagepaysage - UBound(fgtitre)
                 End If
             End If
-            totalpages = Math.Truncate(CDbl(copycontparam.RowCount) / CDbl(linesPerPage)) + 1
+            totalpages = Math.Truncate(copycontparam.RowCount / linesPerPage) + 1
             PrintDocumenttalrotro.PrintController = New Printing.StandardPrintController()
             PrintDocumenttalrotro.Print()
         End If
@@ -568,7 +568,7 @@ Public Class Talrotro
                 linesPerPage = lignesParPagepaysage - UBound(fgtitre)
             End If
         End If
-        totalpages = Math.Truncate(CDbl(copycontparam.RowCount) / CDbl(linesPerPage)) + 1
+        totalpages = Math.Truncate(copycontparam.RowCount / linesPerPage) + 1
         PrintPreviewDialogtalrotro.ShowDialog()
 
     End Function
@@ -639,7 +639,7 @@ Public Class Talrotro
                     retenue = False
                 End If
             ElseIf fgselection = typeselectionexport.selectionsurpremierecolonne Then
-                If Not copycontparam.Rows(CInt(ligneencours)).Cells(0).Value = "OUI" Then
+                If Not copycontparam.Rows(ligneencours).Cells(0).Value = "OUI" Then
                     retenue = False
                 End If
             End If
@@ -688,7 +688,7 @@ Public Class Talrotro
                     retenue = False
                 End If
             ElseIf fgselection = typeselectionexport.selectionsurpremierecolonne Then
-                If Not copycontparam.Rows(CInt(ligneencours)).Cells(0).Value = "OUI" Then
+                If Not copycontparam.Rows(ligneencours).Cells(0).Value = "OUI" Then
                     retenue = False
                 End If
             End If
