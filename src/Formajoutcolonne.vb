@@ -76,7 +76,6 @@ Public Class Formajoutcolonne
 
     Private Sub Formajoutcolonne_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim i As Integer
-        Dim row As DataGridViewRow
         ' Rows first, as chargergrilleparam does: Mono's grid fails to clear the columns under
         ' the rows of an earlier showing.
         Talrotro1.Rows.Clear()
@@ -101,7 +100,6 @@ Public Class Formajoutcolonne
         ' entry i.
         For i = 0 To UBound(parametat.tableaucolonnessupprimees)
 
-            row = New DataGridViewRow()
             Talrotro1.Rows.Add()
 
             Talrotro1.Item(0, i).Value = False

@@ -215,7 +215,6 @@ Public Class Formparam
         End If
     End Sub
     Public Sub Talrotroparam_AjouterColonne(sender As Object, e As EventArgs)
-        Dim i As Integer = 0
         If parametat.tableaucolonnessupprimees Is Nothing Then
             MsgBox("Aucune colonne à ajouter ???")
             Exit Sub

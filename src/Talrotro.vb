@@ -617,7 +617,6 @@ Public Class Talrotro
         Dim i As Integer
         Dim ligneimprimee As Integer = 0
         Dim retenue As Boolean
-        Dim textechaine As String = ""
 
         ' The /15 scale on MarginBounds.Left also appears in imprimerentete, tronquealalargeur and
         ' decalagecolonne. All of them must change together.
@@ -669,7 +668,6 @@ Public Class Talrotro
         Dim i As Integer
         Dim ligneimprimee As Integer = 0
         Dim retenue As Boolean
-        Dim textechaine As String = ""
 
         xpage = e.MarginBounds.Left / 15
         ypage = e.MarginBounds.Top / 15
